@@ -79,7 +79,7 @@ Public Class frmMain
                 gFwAvailable = True
 
                 ' Display the file name to the user
-                lblFileName.Text = Mid(gFwFile, (InStrRev(gFwFile, "\") + 1))
+                lblFileName.Text = Mid(gFwFile, (InStrRev(gFwFile, Path.DirectorySeparatorChar) + 1))
 
                 ' Only the first 32 characters of the file are read. Characters 4 to 9 hold the
                 ' build date as three two-digit pairs, 10 to 17 the version and 18 the beta flag.
@@ -679,6 +679,8 @@ Public Class frmMain
     ' if PASS row is green, otherwise red
     Private Sub dataGrid_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles liveDataGrid.CellFormatting, archiveDataGrid.CellFormatting
         ' Recolours every row on each formatting event, comparing Status with the text "PASS".
+        ' Mono also raises it while a new DataSource removes the old columns.
+        If Not sender.Columns.Contains("Status") Then Exit Sub
         If sender.name.ToString() = "liveDataGrid" Then
             For i As Integer = 0 To (liveDataGrid.Rows.Count - 1)
                 If liveDataGrid.Rows(i).Cells("Status").Value = "PASS" Then
@@ -1352,7 +1354,7 @@ Public Class frmMain
         Dim gridCmd As OleDbCommand = gridCon.CreateCommand
         ' Covers the whole of both chosen days: from 00:00:00 on the first to 23:59:59 on the
         ' last.
-        gridCmd.CommandText = "SELECT [unit], [firmware], [serial], [new_timestamp], [cycle_num], [status] FROM cycle_records WHERE new_timestamp BETWEEN #" & fromDatePicker.Value.ToString("MM/dd/yyyy") & " 00:00:00# AND #" & toDatePicker.Value.ToString("MM/dd/yyyy") & " 23:59:59# ORDER BY timestamp DESC, cycle_num DESC;"
+        gridCmd.CommandText = "SELECT [unit], [firmware], [serial], [new_timestamp], [cycle_num], [status] FROM cycle_records WHERE new_timestamp BETWEEN #" & fromDatePicker.Value.ToString("MM/dd/yyyy") & " 00:00:00# AND #" & toDatePicker.Value.ToString("MM/dd/yyyy") & " 23:59:59# ORDER BY new_timestamp DESC, cycle_num DESC;"
 
         Dim tempDateTime As DateTime
         Dim tempDateTimeStr As String

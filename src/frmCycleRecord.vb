@@ -1,0 +1,3 @@
+Public Class frmCycleRecord
+
+End Class
