@@ -4,6 +4,7 @@
 Imports System.ComponentModel
 Imports System.IO
 Imports System.Threading
+Imports Mono.Unix.Native
 
 Namespace Global.System.IO.Ports
 
@@ -54,23 +55,31 @@ Namespace Global.System.IO.Ports
         End Property
 
         Public Sub Open()
-            input = New FileStream(PortName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+            ' Unbuffered, so that a read hands on what has arrived instead of waiting for more.
+            input = New FileStream(PortName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite, 1)
             output = New FileStream(PortName, FileMode.Open, FileAccess.Write, FileShare.ReadWrite)
             Dim reader As New Thread(AddressOf Receive)
             reader.IsBackground = True
             reader.Start(input)
         End Sub
 
+        ''' <summary>
+        ''' Polls rather than blocks in Read, so that the thread of a closed port ends instead of
+        ''' taking what arrives for the port opened after it.
+        ''' </summary>
         Private Sub Receive(port As Object)
+            Dim stream As FileStream = CType(port, FileStream)
+            Dim waiting() As Pollfd = {New Pollfd() With {.fd = stream.SafeFileHandle.DangerousGetHandle().ToInt32(), .events = PollEvents.POLLIN}}
             Dim chunk(255) As Byte
             Dim count As Integer
-            Do
+            Do While stream Is input
+                If Syscall.poll(waiting, 1, 100) < 1 Then Continue Do
                 Try
-                    count = CType(port, FileStream).Read(chunk, 0, chunk.Length)
+                    count = stream.Read(chunk, 0, chunk.Length)
                 Catch ex As Exception
                     count = 0
                 End Try
-                If count = 0 OrElse port IsNot input Then Exit Do
+                If count = 0 Then Exit Do
                 SyncLock received
                     received.AddRange(chunk.Take(count))
                 End SyncLock

@@ -72,6 +72,10 @@ Public Class App
         If waitForView Then WaitFor(Function() Ui(Function() Main.liveDataGrid.DataSource IsNot Nothing))
     End Sub
 
+    Public Sub WaitForDongle()
+        WaitFor(Function() Ui(Function() Main.lblDongle.Text = DongleLink.Address.ToUpper()))
+    End Sub
+
     Public Function Ui(Of T)(read As Func(Of T)) As T
         Return CType(Main.Invoke(read), T)
     End Function
@@ -92,7 +96,7 @@ Public Class App
     ''' </summary>
     Public Shared Sub Answer(title As String, button As String)
         Dim window As Form = Dialog(title)
-        window.Invoke(Sub() Controls(window).OfType(Of Button)().First(Function(b) b.Text = button).PerformClick())
+        window.Invoke(Sub() Controls(window).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = button).PerformClick())
     End Sub
 
     ''' <summary>
@@ -124,8 +128,13 @@ Public Class App
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If Main.IsDisposed Then Return
-        Ui(Sub() Main.Close())
-        program.Join(15000)
+        If Not Main.IsDisposed Then
+            Ui(Sub() Main.Close())
+            program.Join(15000)
+        End If
+        ' The dongle search ends with a real program's process; here it would go on scanning the
+        ' ports of the tests that follow.
+        Dim search As Thread = CType(GetType(frmMain).GetField("connectThread", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Main), Thread)
+        search?.Abort()
     End Sub
 End Class

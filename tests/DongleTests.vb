@@ -1,0 +1,74 @@
+Public Class DongleTests
+    Private Shared ReadOnly Now As String = DateTime.Now.ToString("yyMMddHHmm")
+
+    <Fact>
+    Public Sub Dongle_IsDetectedAndItsAddressShown()
+        App.CreateDatabase(migrated:=True)
+        Using link As New DongleLink(), program As New App()
+            program.WaitForDongle()
+            Assert.Contains("AT+SRBTADDR?", link.Sent())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CycleRecord_IsStoredAcknowledgedAndListed()
+        App.CreateDatabase(migrated:=True)
+        Using link As New DongleLink(), program As New App()
+            program.WaitForDongle()
+            link.Type("1,CDAT,0,2,2,0201,1,S500," & Now & ",15,Y,40,Y,55,50,60,45,56,44,57,10,11,80,0")
+            ' Too short, then a time that is no date: neither is stored nor acknowledged.
+            link.Type("1,CDAT,0,2,2,0201,1,S501")
+            link.Type("1,CDAT,0,2,2,0201,1,S502,2613451200,15,Y,40,Y,55,50,60,45,56,44,57,10,11,80,0")
+            ' Fields 3 and 4 differ: stored and acknowledged, but the live view is not reloaded.
+            link.Type("1,CDAT,0,1,2,0201,1,S503," & Now & ",16,Y,40,Y,55,50,60,45,56,44,57,10,11,80,1")
+            App.WaitFor(Function() link.Replies().Length = 2)
+            Assert.Equal({"ACK", "ACK"}, link.Replies())
+            Assert.Equal({"S500|15|1", "S503|16|1"}, App.Rows("SELECT serial, cycle_num, unit FROM cycle_records ORDER BY ID"))
+            Assert.Equal({"S500"}, program.Ui(Function() program.Main.liveDataGrid.Rows.Cast(Of DataGridViewRow)().Select(Function(row) row.Cells("Serial").Value.ToString()).ToArray()))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SystemRecord_IsStoredAndAcknowledged()
+        App.CreateDatabase(migrated:=True)
+        Using link As New DongleLink(), program As New App()
+            program.WaitForDongle()
+            link.Type("1,SDAT,0,1,1,0201,1,S600,2612150930,7,door")
+            App.WaitFor(Function() link.Replies().Length = 1)
+            Assert.Equal({"ACK"}, link.Replies())
+            Assert.Equal({"S600|0201|1|12/15/2026 09:30:00|7"}, App.Rows("SELECT serial, firmware, unit, new_timestamp, event FROM system_records"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PairingRequest_IsAnsweredAsTheUserChooses()
+        App.CreateDatabase(migrated:=True)
+        Using link As New DongleLink(), program As New App()
+            program.WaitForDongle()
+            ' A model index outside the table gets no reply.
+            link.Type("1,PAIR?,0,101,SN41")
+            link.Type("1,PAIR?,0,1,SN42")
+            Dim request As frmPairRequest = CType(App.Dialog("Pairing Request"), frmPairRequest)
+            Assert.StartsWith("HYGEA D3NTAL - Serial: SN42", request.Invoke(Function() request.lblModelInfo.Text))
+            App.Answer("Pairing Request", "Yes")
+            App.WaitFor(Function() link.Replies().Length = 1)
+            link.Type("1,PAIR?,0,0,SN43")
+            request = CType(App.Dialog("Pairing Request"), frmPairRequest)
+            Assert.StartsWith("N/A - Serial: SN43", request.Invoke(Function() request.lblModelInfo.Text))
+            App.Answer("Pairing Request", "No")
+            App.WaitFor(Function() link.Replies().Length = 2)
+            Assert.Equal({"ACK", "NAK"}, link.Replies())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Close_SwitchesTheDongleOff()
+        App.CreateDatabase(migrated:=True)
+        Using link As New DongleLink()
+            Using program As New App()
+                program.WaitForDongle()
+            End Using
+            App.WaitFor(Function() link.Sent().Contains("AT+SRBTSTATE=0,0"))
+        End Using
+    End Sub
+End Class
