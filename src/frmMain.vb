@@ -1079,10 +1079,8 @@ Public Class frmMain
                                                        Dim timeout As Short
 
                                                        gDownloadInProgress = True
-                                                       ' The loop ends after the first chunk shorter than
-                                                       ' 32 bytes. chunkLen starts at the file length only
-                                                       ' so the first pass enters.
-                                                       While chunkLen >= 32
+                                                       ' One pass per packet, until the whole file is sent.
+                                                       While offset < fileLength
                                                            If fileLength - offset >= 32 Then
                                                                chunkLen = 32
                                                            Else

@@ -87,14 +87,8 @@ Namespace Global.System.Data.OleDb
             Return ToSqlite().ExecuteNonQuery()
         End Function
 
-        ''' <summary>
-        ''' A statement that returns no rows, such as an INSERT, is finished at once, so that its
-        ''' change is committed as Jet's would be.
-        ''' </summary>
         Public Function ExecuteReader() As OleDbDataReader
-            Dim reader As SqliteDataReader = ToSqlite().ExecuteReader()
-            If reader.FieldCount = 0 Then reader.Close()
-            Return New OleDbDataReader(reader)
+            Return New OleDbDataReader(ToSqlite().ExecuteReader())
         End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose

@@ -13,6 +13,7 @@ Public Class DongleTests
     <Fact>
     Public Sub CycleRecord_IsStoredAcknowledgedAndListed()
         App.CreateDatabase(migrated:=True)
+        App.AddCycle("S499", DateTime.Today.AddDays(-1), "14", "0")
         Using link As New DongleLink(), program As New App()
             program.WaitForDongle()
             link.Type("1,CDAT,0,2,2,0201,1,S500," & Now & ",15,Y,40,Y,55,50,60,45,56,44,57,10,11,80,0")
@@ -23,8 +24,8 @@ Public Class DongleTests
             link.Type("1,CDAT,0,1,2,0201,1,S503," & Now & ",16,Y,40,Y,55,50,60,45,56,44,57,10,11,80,1")
             App.WaitFor(Function() link.Replies().Length = 2)
             Assert.Equal({"ACK", "ACK"}, link.Replies())
-            Assert.Equal({"S500|15|1", "S503|16|1"}, App.Rows("SELECT serial, cycle_num, unit FROM cycle_records ORDER BY ID"))
-            Assert.Equal({"S500"}, program.Ui(Function() program.Main.liveDataGrid.Rows.Cast(Of DataGridViewRow)().Select(Function(row) row.Cells("Serial").Value.ToString()).ToArray()))
+            Assert.Equal({"S499|14|1", "S500|15|1", "S503|16|1"}, App.Rows("SELECT serial, cycle_num, unit FROM cycle_records ORDER BY ID"))
+            Assert.Equal({"S500", "S499"}, program.Ui(Function() program.Main.liveDataGrid.Rows.Cast(Of DataGridViewRow)().Select(Function(row) row.Cells("Serial").Value.ToString()).ToArray()))
         End Using
     End Sub
 

@@ -3,13 +3,13 @@ Imports System.Text
 
 Public Class FirmwareTests
     ''' <summary>
-    ''' A 100-byte update file: build date 151226 in characters 4 to 9, version 02010300 in 10 to 17,
-    ''' the beta flag in 18; after the first 32, bytes of every kind.
+    ''' An update file: build date 151226 in characters 4 to 9, version 02010300 in 10 to 17, the
+    ''' beta flag in 18; after the first 32, bytes of every kind.
     ''' </summary>
-    Private Shared Function UpdateFile(beta As String) As String
+    Private Shared Function UpdateFile(beta As String, Optional length As Integer = 100) As String
         Dim name As String = Path.Combine(Path.GetTempPath(), "update.qfu")
         Dim header() As Byte = Encoding.ASCII.GetBytes("QFU015122602010300" & beta & "HYGEA D3NTAL ")
-        File.WriteAllBytes(name, header.Concat(Enumerable.Range(0, 68).Select(Function(i) CByte((i * 37 + 200) Mod 256))).ToArray())
+        File.WriteAllBytes(name, header.Concat(Enumerable.Range(0, length - 32).Select(Function(i) CByte((i * 37 + 200) Mod 256))).ToArray())
         Return name
     End Function
 
@@ -78,6 +78,13 @@ Public Class FirmwareTests
                 data = data.Concat(Enumerable.Range(0, hex.Length \ 2).Select(Function(i) Convert.ToByte(hex.Substring(i * 2, 2), 16)))
             Next
             Assert.Equal(File.ReadAllBytes(fileName), data.ToArray())
+
+            ' A file of whole packets ends with its last full one.
+            Load(program, UpdateFile("1", length:=64))
+            link.Type("1,FW#")
+            App.WaitFor(Function() link.Replies().Length >= 7)
+            Threading.Thread.Sleep(600) ' time for one packet more, were there one
+            Assert.Equal({"0001,0002,", "0002,0002,"}, link.Replies().Skip(5).Select(Function(packet) packet.Substring(0, 10)))
         End Using
     End Sub
 End Class
