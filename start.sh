@@ -3,7 +3,7 @@
 # there is none, sets up the printer stand-in, links the dongle stand-in to /dev/ttyUSB0 through
 # socat and starts the program (under Xvfb where there is no display). Each line typed here goes to
 # the program as a unit's message, e.g. 1,SDAT,0,1,1,0201,1,S600,2612150930,7,door; every command
-# the program sends the dongle is printed. Ctrl-D ends the dongle; close the window to end the program.
+# the program sends the dongle is printed. Ctrl-D ends the dongle, socat and the program.
 set -e
 cd "$(dirname "$0")"
 dotnet build -v q src/TalroRio.vbproj
