@@ -12,8 +12,9 @@ db="/usr/share/Telnomex/Validation Suite/telnomex.mdb"
 [ -f "$db" ] || { mkdir -p "$(dirname "$db")"; sqlite3 "$db" < src/telnomex.sql; }
 bash stubs/printer.sh
 socat pty,raw,echo=0,link=/dev/ttyUSB0 pty,raw,echo=0,link=/tmp/talrorio-dongle &
-trap 'kill $(jobs -p) 2>/dev/null' EXIT
 sleep 1
 if [ -n "$DISPLAY" ]; then run=(); else run=(xvfb-run -a); fi
 "${run[@]}" mono src/bin/Debug/net48/TalroRio.exe &
+# Ends the program, then socat. Under xvfb-run the program is its child; xvfb-run then ends its Xvfb.
+trap 'pkill -P $! mono || kill $!; kill %1; wait' EXIT
 mono stubs/Dongle/bin/Debug/net48/Dongle.exe /tmp/talrorio-dongle 00:1a:7d:da:71:13

@@ -243,6 +243,7 @@ Public Class frmMain
             updateCon.Dispose()
             updateCmd.Dispose()
             Application.Exit()
+            Exit Sub
         End Try
 
         updateCon.Close()

@@ -134,7 +134,13 @@ Public Class App
         End If
         ' The dongle search ends with a real program's process; here it would go on scanning the
         ' ports of the tests that follow.
-        Dim search As Thread = CType(GetType(frmMain).GetField("connectThread", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Main), Thread)
-        search?.Abort()
+        Search()?.Abort()
     End Sub
+
+    ''' <summary>
+    ''' The dongle search thread, once the startup has made it.
+    ''' </summary>
+    Public Function Search() As Thread
+        Return CType(GetType(frmMain).GetField("connectThread", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Main), Thread)
+    End Function
 End Class

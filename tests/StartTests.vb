@@ -22,6 +22,8 @@ Public Class StartTests
             App.Answer("Validation Suite", "OK")
             App.WaitFor(Function() program.Main.IsDisposed)
             Assert.Empty(Application.OpenForms)
+            ' The start goes no further: no dongle search.
+            Assert.Null(program.Search())
         End Using
     End Sub
 End Class

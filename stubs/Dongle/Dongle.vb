@@ -1,7 +1,7 @@
 ' Stand-in for the Bluetooth dongle and the units beyond it, run on the other end of a socat pty
 ' pair whose first end is /dev/ttyUSB0. It answers frmMain's AT handshake, sends each line typed on
 ' its input to the program as a unit's message, prints every command the program sends, and
-' acknowledges each firmware packet as a unit does.
+' acknowledges each firmware packet as a unit does. It ends at the end of its input.
 ' Usage: mono Dongle.exe <pty> <Bluetooth address>
 Imports System.IO
 Imports System.Text
@@ -38,6 +38,7 @@ Module Dongle
             Send("+SRSPP_DATA: " & line)
             line = Console.ReadLine()
         Loop
+        Environment.Exit(0)
     End Sub
 
     Private Sub Answer(command As String, address As String)
