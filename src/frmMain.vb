@@ -192,7 +192,7 @@ Public Class frmMain
                         ' convert to native DateTime object
                         Dim newTimestamp As New DateTime(CShort(Mid(tempTimestamp, 1, 2)) + 2000, CShort(Mid(tempTimestamp, 3, 2)), CShort(Mid(tempTimestamp, 5, 2)), CShort(Mid(tempTimestamp, 7, 2)), CShort(Mid(tempTimestamp, 9, 2)), 0)
                         ' write back into database with original ID
-                        updateCmd.CommandText = "UPDATE system_records SET new_timestamp=#" & newTimestamp.ToString("MM/dd/yyyy HH:mm") & "# WHERE ID=" & idTimestamp(0, index) & ";"
+                        updateCmd.CommandText = "UPDATE system_records SET new_timestamp=#" & newTimestamp.ToString("MM/dd/yyyy HH:mm", System.Globalization.CultureInfo.InvariantCulture) & "# WHERE ID=" & idTimestamp(0, index) & ";"
                         ' The # literal is written month first, the order Jet uses for date
                         ' literals.
                         updateCmd.ExecuteNonQuery()
@@ -227,7 +227,7 @@ Public Class frmMain
                         ' convert to native DateTime object
                         Dim newTimestamp As New DateTime(CShort(Mid(tempTimestamp, 1, 2)) + 2000, CShort(Mid(tempTimestamp, 3, 2)), CShort(Mid(tempTimestamp, 5, 2)), CShort(Mid(tempTimestamp, 7, 2)), CShort(Mid(tempTimestamp, 9, 2)), 0)
                         ' write back into database with original ID
-                        updateCmd.CommandText = "UPDATE cycle_records SET new_timestamp=#" & newTimestamp.ToString("MM/dd/yyyy HH:mm") & "# WHERE ID=" & idTimestamp(0, index) & ";"
+                        updateCmd.CommandText = "UPDATE cycle_records SET new_timestamp=#" & newTimestamp.ToString("MM/dd/yyyy HH:mm", System.Globalization.CultureInfo.InvariantCulture) & "# WHERE ID=" & idTimestamp(0, index) & ";"
                         updateCmd.ExecuteNonQuery()
                     Next
                 End If
@@ -345,8 +345,14 @@ Public Class frmMain
                     For count = 0 To (gSerialPorts.Length - 1)
                         If Me.serialPort.IsOpen = False Then
                             Me.serialPort.PortName = gSerialPorts(count)
-                            Me.serialPort.Open()
-                            Me.serialPort.DiscardInBuffer()
+                            ' A port that can't be opened, such as one in use by another program,
+                            ' stays closed and is passed over.
+                            Try
+                                Me.serialPort.Open()
+                                Me.serialPort.DiscardInBuffer()
+                            Catch ex As Exception
+
+                            End Try
                         End If
 
                         If Me.serialPort.IsOpen Then
@@ -377,15 +383,17 @@ Public Class frmMain
                                     Me.serialPort.Write(N, 0, N.Length)
                                     Thread.Sleep(250)
 
-                                    ' Waits with no time limit until the first byte is there, then
-                                    ' reads only what has arrived so far.
-                                    While True
+                                    ' Waits up to 500 ms more for the first byte, then reads only what
+                                    ' has arrived so far. With no reply the response stays empty and
+                                    ' the check fails.
+                                    For wait As Integer = 0 To 500 Step 5
                                         If Me.serialPort.BytesToRead > 0 Then
                                             Me.serialPort.Read(rxBuf, 0, Me.serialPort.BytesToRead)
                                             response = System.Text.Encoding.ASCII.GetString(rxBuf)
-                                            Exit While
+                                            Exit For
                                         End If
-                                    End While
+                                        Thread.Sleep(5)
+                                    Next
                                     sPort = response
                                     ' The reply must contain the expected module identifier before
                                     ' any further setup is sent.
@@ -400,13 +408,14 @@ Public Class frmMain
                                         Me.serialPort.Write(N, 0, N.Length)
                                         Thread.Sleep(250)
 
-                                        While True
+                                        For wait As Integer = 0 To 500 Step 5
                                             If Me.serialPort.BytesToRead > 0 Then
                                                 Me.serialPort.Read(rxBuf, 0, Me.serialPort.BytesToRead)
                                                 response = System.Text.Encoding.ASCII.GetString(rxBuf)
-                                                Exit While
+                                                Exit For
                                             End If
-                                        End While
+                                            Thread.Sleep(5)
+                                        Next
                                         sPort = response
                                         ' A reply containing "916" leads to the second SRBTSYSTEM
                                         ' command, whose reply must hold OK; any other reply must
@@ -422,13 +431,14 @@ Public Class frmMain
                                             Me.serialPort.Write(N, 0, N.Length)
                                             Thread.Sleep(250)
 
-                                            While True
+                                            For wait As Integer = 0 To 500 Step 5
                                                 If Me.serialPort.BytesToRead > 0 Then
                                                     Me.serialPort.Read(rxBuf, 0, Me.serialPort.BytesToRead)
                                                     response = System.Text.Encoding.ASCII.GetString(rxBuf)
-                                                    Exit While
+                                                    Exit For
                                                 End If
-                                            End While
+                                                Thread.Sleep(5)
+                                            Next
                                             sPort = response
                                             If InStr(response.ToUpper(), "OK") <> 0 Then gDongleDetected = True
                                         ElseIf InStr(response.ToUpper(), "OK") <> 0 Then
@@ -445,13 +455,14 @@ Public Class frmMain
                                             Me.serialPort.Write(N, 0, N.Length)
                                             Thread.Sleep(250)
 
-                                            While True
+                                            For wait As Integer = 0 To 500 Step 5
                                                 If Me.serialPort.BytesToRead > 0 Then
                                                     Me.serialPort.Read(rxBuf, 0, Me.serialPort.BytesToRead)
                                                     response = System.Text.Encoding.ASCII.GetString(rxBuf)
-                                                    Exit While
+                                                    Exit For
                                                 End If
-                                            End While
+                                                Thread.Sleep(5)
+                                            Next
                                             sPort = response
                                             ' Same pattern: a reply with "916" retries at 6,6 and
                                             ' that reply must hold OK; otherwise the 7,7 reply
@@ -467,13 +478,14 @@ Public Class frmMain
                                                 Me.serialPort.Write(N, 0, N.Length)
                                                 Thread.Sleep(250)
 
-                                                While True
+                                                For wait As Integer = 0 To 500 Step 5
                                                     If Me.serialPort.BytesToRead > 0 Then
                                                         Me.serialPort.Read(rxBuf, 0, Me.serialPort.BytesToRead)
                                                         response = System.Text.Encoding.ASCII.GetString(rxBuf)
-                                                        Exit While
+                                                        Exit For
                                                     End If
-                                                End While
+                                                    Thread.Sleep(5)
+                                                Next
                                                 sPort = response
                                                 If InStr(response.ToUpper(), "OK") = 0 Then gDongleDetected = False
                                             ElseIf InStr(response.ToUpper(), "OK") = 0 Then
@@ -492,13 +504,14 @@ Public Class frmMain
                                                 Me.serialPort.Write(N, 0, N.Length)
                                                 Thread.Sleep(250)
 
-                                                While True
+                                                For wait As Integer = 0 To 500 Step 5
                                                     If Me.serialPort.BytesToRead > 0 Then
                                                         Me.serialPort.Read(rxBuf, 0, Me.serialPort.BytesToRead)
                                                         response = System.Text.Encoding.ASCII.GetString(rxBuf)
-                                                        Exit While
+                                                        Exit For
                                                     End If
-                                                End While
+                                                    Thread.Sleep(5)
+                                                Next
                                                 sPort = response
                                             End If
 
@@ -512,13 +525,14 @@ Public Class frmMain
                                                 Me.serialPort.Write(N, 0, N.Length)
                                                 Thread.Sleep(250)
 
-                                                While True
+                                                For wait As Integer = 0 To 500 Step 5
                                                     If Me.serialPort.BytesToRead > 0 Then
                                                         Me.serialPort.Read(rxBuf, 0, Me.serialPort.BytesToRead)
                                                         response = System.Text.Encoding.ASCII.GetString(rxBuf)
-                                                        Exit While
+                                                        Exit For
                                                     End If
-                                                End While
+                                                    Thread.Sleep(5)
+                                                Next
                                                 sPort = response
                                                 ' The state command must answer OK or detection
                                                 ' fails.
@@ -535,13 +549,14 @@ Public Class frmMain
                                                 Me.serialPort.Write(N, 0, N.Length)
                                                 Thread.Sleep(250)
 
-                                                While True
+                                                For wait As Integer = 0 To 500 Step 5
                                                     If Me.serialPort.BytesToRead > 0 Then
                                                         Me.serialPort.Read(rxBuf, 0, Me.serialPort.BytesToRead)
                                                         response = System.Text.Encoding.ASCII.GetString(rxBuf)
-                                                        Exit While
+                                                        Exit For
                                                     End If
-                                                End While
+                                                    Thread.Sleep(5)
+                                                Next
                                                 sPort = response
                                                 If InStr(response.ToUpper(), "ADDR") <> 0 Then
                                                     ' Takes the 17 characters after the first double
@@ -580,11 +595,13 @@ Public Class frmMain
                             End If
 
                         End If
+                        ' The first port that passes keeps the dongle; the rest are not tried.
+                        If gDongleDetected Then Exit For
                     Next
                 End If
             Else
-                'scan for comports that are in range, close open port if no longer in range
-
+                'scan for comports that are in range
+                count = 0
                 Using mosearch As New ManagementObjectSearcher("root\cimv2", _
                     "SELECT * FROM Win32_PnPEntity WHERE Name LIKE '%USB Serial Port%'")
 
@@ -620,7 +637,7 @@ Public Class frmMain
         dataTable.Columns.Add("Cycle No.")
         dataTable.Columns.Add("Status")
 
-        updateCmd.CommandText = "SELECT [unit], [firmware], [serial], [new_timestamp], [cycle_num], [status] FROM cycle_records WHERE new_timestamp >= #" & DateTime.Now.Subtract(TimeSpan.FromDays(7)).ToString("MM/dd/yyyy") & " 00:00:00# ORDER BY new_timestamp DESC, cycle_num DESC;"
+        updateCmd.CommandText = "SELECT [unit], [firmware], [serial], [new_timestamp], [cycle_num], [status] FROM cycle_records WHERE new_timestamp >= #" & DateTime.Now.Subtract(TimeSpan.FromDays(7)).ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & " 00:00:00# ORDER BY new_timestamp DESC, cycle_num DESC;"
 
         Dim tempDateTime As DateTime
         Dim tempDateTimeStr As String
@@ -1261,7 +1278,7 @@ Public Class frmMain
                 e.Graphics.DrawString(commandReader(8), myfont2, mybrush, mmToPoints(labelOffset), mmToPoints(y)) 'left align
                 y = y + 5
                 e.Graphics.DrawString("Sonozyme Added:", myfont3, mybrush, mmToPoints(textOffset), mmToPoints(y)) 'left align
-                e.Graphics.DrawString("YES", myfont2, mybrush, mmToPoints(labelOffset), mmToPoints(y)) 'left align
+                e.Graphics.DrawString(If(commandReader(9) = "Y", "YES", "NO"), myfont2, mybrush, mmToPoints(labelOffset), mmToPoints(y)) 'left align
 
                 y = y + 10
                 e.Graphics.DrawString("Set Parameters", myfont2, mybrush, (mmToPoints(textOffset)), mmToPoints(y)) 'left align
@@ -1353,7 +1370,7 @@ Public Class frmMain
         Dim gridCmd As OleDbCommand = gridCon.CreateCommand
         ' Covers the whole of both chosen days: from 00:00:00 on the first to 23:59:59 on the
         ' last.
-        gridCmd.CommandText = "SELECT [unit], [firmware], [serial], [new_timestamp], [cycle_num], [status] FROM cycle_records WHERE new_timestamp BETWEEN #" & fromDatePicker.Value.ToString("MM/dd/yyyy") & " 00:00:00# AND #" & toDatePicker.Value.ToString("MM/dd/yyyy") & " 23:59:59# ORDER BY new_timestamp DESC, cycle_num DESC;"
+        gridCmd.CommandText = "SELECT [unit], [firmware], [serial], [new_timestamp], [cycle_num], [status] FROM cycle_records WHERE new_timestamp BETWEEN #" & fromDatePicker.Value.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & " 00:00:00# AND #" & toDatePicker.Value.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & " 23:59:59# ORDER BY new_timestamp DESC, cycle_num DESC;"
 
         Dim tempDateTime As DateTime
         Dim tempDateTimeStr As String

@@ -71,12 +71,12 @@ Namespace Global.System.Data.OleDb
 
         ''' <summary>
         ''' Jet's #MM/dd/yyyy HH:mm# and #MM/dd/yyyy HH:mm:ss# literals become the text that SQLite
-        ''' stores for a Date parameter, so both compare and sort alike. ? parameters bind in the
-        ''' order they were added.
+        ''' stores for a Date parameter, so both compare and sort alike; a literal in any other form
+        ''' is an error. ? parameters bind in the order they were added.
         ''' </summary>
         Private Function ToSqlite() As SqliteCommand
             Dim command As SqliteCommand = owner.Connection.CreateCommand()
-            command.CommandText = Regex.Replace(CommandText, "#([^#]+)#", Function(literal) "'" & DateTime.Parse(literal.Groups(1).Value, CultureInfo.InvariantCulture).ToString("yyyy-MM-dd HH:mm:ss") & "'")
+            command.CommandText = Regex.Replace(CommandText, "#([^#]+)#", Function(literal) "'" & DateTime.ParseExact(literal.Groups(1).Value, {"MM/dd/yyyy HH:mm", "MM/dd/yyyy HH:mm:ss"}, CultureInfo.InvariantCulture, DateTimeStyles.None).ToString("yyyy-MM-dd HH:mm:ss") & "'")
             For Each parameter As OleDbParameter In Parameters
                 command.Parameters.Add(New SqliteParameter() With {.Value = parameter.Value})
             Next

@@ -59,12 +59,16 @@ Public Class App
     End Function
 
     ''' <summary>
-    ''' Starts the program and, unless told not to, waits until its startup has loaded the live view.
+    ''' Starts the program, in the given culture where one is named, and, unless told not to, waits
+    ''' until its startup has loaded the live view.
     ''' </summary>
-    Public Sub New(Optional waitForView As Boolean = True)
+    Public Sub New(Optional waitForView As Boolean = True, Optional culture As String = Nothing)
         ' In the background: Mono routes Application.Exit's quit to the process's first UI thread, so
         ' a later one may outlive its closed window.
-        program = New Thread(Sub() My.Application.Run(New String() {}))
+        program = New Thread(Sub()
+                                 If culture IsNot Nothing Then Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(culture)
+                                 My.Application.Run(New String() {})
+                             End Sub)
         program.IsBackground = True
         program.SetApartmentState(ApartmentState.STA)
         program.Start()
@@ -129,7 +133,8 @@ Public Class App
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If Not Main.IsDisposed Then
-            Ui(Sub() Main.Close())
+            ' Not waited for: a close that hangs fails the test instead of stopping the run.
+            Main.BeginInvoke(Sub() Main.Close())
             program.Join(15000)
         End If
         ' The dongle search ends with a real program's process; here it would go on scanning the

@@ -15,11 +15,14 @@ Public Class DongleLink
     Private ReadOnly dongle As Process
     Private ReadOnly received As New List(Of String)
 
-    Public Sub New()
+    ''' <summary>
+    ''' Links the dongle stand-in, which leaves the commands that start with unanswered without reply.
+    ''' </summary>
+    Public Sub New(Optional unanswered As String = "")
         socat = Process.Start("socat", "pty,raw,echo=0,link=" & Port & " pty,raw,echo=0,link=" & otherEnd)
         App.WaitFor(Function() File.Exists(Port) AndAlso File.Exists(otherEnd))
         Dim dongleExe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Dongle.exe")
-        dongle = Process.Start(New ProcessStartInfo("mono", """" & dongleExe & """ " & otherEnd & " " & Address) With {
+        dongle = Process.Start(New ProcessStartInfo("mono", """" & dongleExe & """ " & otherEnd & " " & Address & " " & unanswered) With {
             .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True})
         AddHandler dongle.OutputDataReceived, Sub(sender, e)
                                                   SyncLock received

@@ -1,12 +1,38 @@
+Imports Mono.Unix.Native
+
 Public Class DongleTests
     Private Shared ReadOnly Now As String = DateTime.Now.ToString("yyMMddHHmm")
 
     <Fact>
     Public Sub Dongle_IsDetectedAndItsAddressShown()
         App.CreateDatabase(migrated:=True)
-        Using link As New DongleLink(), program As New App()
-            program.WaitForDongle()
-            Assert.Contains("AT+SRBTADDR?", link.Sent())
+        ' A second port: one that can't be opened until the dongle is plugged in, then the dongle's.
+        Syscall.symlink("/dev/ttyUSB0", "/dev/ttyUSB1")
+        Try
+            Using program As New App()
+                ' The first pass has failed to open it and sleeps.
+                App.WaitFor(Function() program.Search().ThreadState.HasFlag(Threading.ThreadState.WaitSleepJoin))
+                Using link As New DongleLink()
+                    program.WaitForDongle()
+                    Threading.Thread.Sleep(11000) ' two more passes
+                    Assert.Contains("AT+SRBTADDR?", link.Sent())
+                    ' The handshake ran once: the other port to the same dongle was not tried.
+                    Assert.Equal(1, link.Sent().Count(Function(command) command = "AT+SRBTNAME?"))
+                    ' The port list holds the last pass's ports alone.
+                    Assert.Equal(2, CType(GetType(frmMain).GetField("gSerialPorts", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(program.Main), String()).Length)
+                End Using
+            End Using
+        Finally
+            IO.File.Delete("/dev/ttyUSB1")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Dongle_ThatStopsAnswering_IsTriedAgainOnTheNextPass()
+        App.CreateDatabase(migrated:=True)
+        Using link As New DongleLink(unanswered:="AT+FMI"), program As New App()
+            App.WaitFor(Function() link.Sent().Count(Function(command) command = "AT+SRBTNAME?") = 2)
+            Assert.Equal("DISCONNECTED", program.Ui(Function() program.Main.lblDongle.Text))
         End Using
     End Sub
 

@@ -31,13 +31,18 @@ Public Class RecordTests
         App.AddCycle("EARLY", first, "9", "0")
         App.AddCycle("LATE", first.AddDays(1).AddHours(23).AddMinutes(59), "1", "1")
         App.AddCycle("AFTER", first.AddDays(2), "5", "0")
-        Using program As New App()
-            program.Ui(Sub()
-                           program.Main.tabControl.SelectedTab = program.Main.tabArchivedData
-                           program.Main.toDatePicker.Value = first.AddDays(1)
-                           program.Main.fromDatePicker.Value = first
-                           program.Main.btnGo.PerformClick()
-                       End Sub)
+        ' A culture whose date separator is not "/".
+        Using program As New App(culture:="de-DE")
+            ' Without the test's own culture, as a user's click comes.
+            Using Threading.ExecutionContext.SuppressFlow()
+                program.Main.BeginInvoke(Sub()
+                                             program.Main.tabControl.SelectedTab = program.Main.tabArchivedData
+                                             program.Main.toDatePicker.Value = first.AddDays(1)
+                                             program.Main.fromDatePicker.Value = first
+                                             program.Main.btnGo.PerformClick()
+                                         End Sub)
+            End Using
+            App.WaitFor(Function() program.Ui(Function() program.Main.archiveDataGrid.Rows.Count > 0))
             Assert.Equal({"LATE", "EARLY"}, program.Ui(Function() Column(program.Main.archiveDataGrid, "Serial")))
         End Using
     End Sub
@@ -90,24 +95,32 @@ Public Class RecordTests
     Public Sub PrintRecord_PreviewsThePageUntilAClickOnTheForm()
         App.CreateDatabase(migrated:=True)
         App.AddCycle("S100", Today.AddHours(9).AddMinutes(30), "12", "0")
+        App.AddCycle("S101", Today.AddHours(9), "11", "0")
+        App.Execute("UPDATE cycle_records SET sonozyme = 'N' WHERE serial = 'S101'")
         Using program As New App()
             Dim main As frmMain = program.Main
-            program.Ui(Sub()
-                           main.liveDataGrid.CurrentCell = main.liveDataGrid.Rows(0).Cells(0)
-                           App.Raise(main.liveDataGrid, "OnCellClick", New DataGridViewCellEventArgs(0, 0))
-                       End Sub)
-            Assert.True(program.Ui(Function() main.btnLivePrint.Enabled))
-
-            main.BeginInvoke(Sub() main.btnLivePrint.PerformClick())
-            App.Answer("Print", "OK")
-            Dim preview As PrintPreviewDialog = App.WaitFor(Function() Application.OpenForms.OfType(Of PrintPreviewDialog)().FirstOrDefault(Function(form) form.Visible))
-            ' Mono keeps the rendered pages in page_infos; the page is drawn in hundredths of an inch.
-            Dim pages = App.WaitFor(Function() preview.Invoke(Function() GetType(PrintPreviewControl).GetField("page_infos", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(preview.PrintPreviewControl)))
-            Dim page As Bitmap = CType(pages(0).Image, Bitmap)
-            Dim inked = Function(top As Integer) Enumerable.Range(59, 300).Count(Function(x) Enumerable.Range(top, 20).Any(Function(y) page.GetPixel(x, y).GetBrightness() < 0.5))
-            Assert.True(inked(67) > 50, "the title, 17 mm down")
-            Assert.True(inked(157) > 10, "the first field, 40 mm down")
-            preview.Invoke(Sub() preview.Close())
+            ' Clicks a row, prints it and gives the preview's page, drawn in hundredths of an inch.
+            Dim printed = Function(row As Integer) As Bitmap
+                              program.Ui(Sub()
+                                             main.liveDataGrid.CurrentCell = main.liveDataGrid.Rows(row).Cells(0)
+                                             App.Raise(main.liveDataGrid, "OnCellClick", New DataGridViewCellEventArgs(0, row))
+                                         End Sub)
+                              Assert.True(program.Ui(Function() main.btnLivePrint.Enabled))
+                              main.BeginInvoke(Sub() main.btnLivePrint.PerformClick())
+                              App.Answer("Print", "OK")
+                              Dim preview As PrintPreviewDialog = App.WaitFor(Function() Application.OpenForms.OfType(Of PrintPreviewDialog)().FirstOrDefault(Function(form) form.Visible))
+                              ' Mono keeps the rendered pages in page_infos.
+                              Dim pages = App.WaitFor(Function() preview.Invoke(Function() GetType(PrintPreviewControl).GetField("page_infos", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(preview.PrintPreviewControl)))
+                              Dim page As New Bitmap(CType(pages(0).Image, Bitmap))
+                              preview.Invoke(Sub() preview.Close())
+                              Return page
+                          End Function
+            Dim inked = Function(page As Bitmap, left As Integer, top As Integer) Enumerable.Range(left, 300).Count(Function(x) Enumerable.Range(top, 20).Any(Function(y) page.GetPixel(x, y).GetBrightness() < 0.5))
+            Dim withSonozyme As Bitmap = printed(0)
+            Assert.True(inked(withSonozyme, 59, 67) > 50, "the title, 17 mm down")
+            Assert.True(inked(withSonozyme, 59, 157) > 10, "the first field, 40 mm down")
+            ' Sonozyme Added, 70 mm down: S101's NO is narrower than S100's YES.
+            Assert.True(inked(printed(1), 315, 276) < inked(withSonozyme, 315, 276), "Sonozyme Added")
 
             program.Ui(Sub() App.Raise(main, "OnClick", EventArgs.Empty))
             Assert.False(program.Ui(Function() main.btnLivePrint.Enabled))

@@ -4,7 +4,8 @@ Public Class StartTests
         App.CreateDatabase(migrated:=False)
         App.Execute("INSERT INTO cycle_records (firmware, unit, serial, [timestamp], cycle_num, status) VALUES ('0201', 1, 'S1', 2612150930, '1', '0'), ('0201', 1, 'S2', 612150930, '2', '0')")
         App.Execute("INSERT INTO system_records (firmware, unit, serial, [timestamp], event, info) VALUES ('0201', 1, 'S1', 2612150930, '3', 'x')")
-        Using program As New App()
+        ' A culture whose date separator is not "/".
+        Using program As New App(culture:="de-DE")
             Assert.Equal("TalroRio V2.1.0", program.Ui(Function() program.Main.Text))
             Assert.Equal({"Live Cycle Data", "Archived Cycle Data", "Firmware Update"}, program.Ui(Function() program.Main.tabControl.TabPages.Cast(Of TabPage).Select(Function(page) page.Text).ToArray()))
             Assert.Equal("DISCONNECTED", program.Ui(Function() program.Main.lblDongle.Text))

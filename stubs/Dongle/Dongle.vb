@@ -1,8 +1,9 @@
 ' Stand-in for the Bluetooth dongle and the units beyond it, run on the other end of a socat pty
 ' pair whose first end is /dev/ttyUSB0. It answers frmMain's AT handshake, sends each line typed on
 ' its input to the program as a unit's message, prints every command the program sends, and
-' acknowledges each firmware packet as a unit does. It ends at the end of its input.
-' Usage: mono Dongle.exe <pty> <Bluetooth address>
+' acknowledges each firmware packet as a unit does. It ends at the end of its input. Given a third
+' argument, it leaves the commands that start with it unanswered, as a dongle that stops answering.
+' Usage: mono Dongle.exe <pty> <Bluetooth address> [unanswered command]
 Imports System.IO
 Imports System.Text
 Imports System.Text.RegularExpressions
@@ -23,7 +24,7 @@ Module Dongle
         Do While received >= 0
             If received = 13 Then
                 Console.WriteLine(command.ToString())
-                Answer(command.ToString(), args(1))
+                If args.Length < 3 OrElse Not command.ToString().StartsWith(args(2)) Then Answer(command.ToString(), args(1))
                 command.Clear()
             Else
                 command.Append(ChrW(received))
