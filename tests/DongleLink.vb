@@ -16,7 +16,7 @@ Public Class DongleLink
     Private ReadOnly received As New List(Of String)
 
     ''' <summary>
-    ''' Links the dongle stand-in, which leaves the commands that start with unanswered without reply.
+    ''' Links the dongle stand-in; where unanswered is given, commands that start with it get no reply.
     ''' </summary>
     Public Sub New(Optional unanswered As String = "")
         socat = Process.Start("socat", "pty,raw,echo=0,link=" & Port & " pty,raw,echo=0,link=" & otherEnd)
