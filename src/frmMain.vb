@@ -306,7 +306,6 @@ Public Class frmMain
     ''' passes every step stays open and the worker threads are started.
     ''' </summary>
     Private Sub Find_Dongle()
-        Dim sPort As String = ""
         Dim rxBuf(250) As Byte
         Dim response As String = ""
         Dim count As Int16
@@ -367,7 +366,6 @@ Public Class frmMain
                                 ' The whole 251-byte buffer is decoded; the zeroed tail becomes
                                 ' NUL characters, which the text checks ignore.
                                 response = System.Text.Encoding.ASCII.GetString(rxBuf)
-                                sPort = response
                                 ' Matching is case-insensitive because the reply is upper-cased
                                 ' first.
                                 If InStr(response.ToUpper(), "HYGEA-DONGLE") <> 0 Then
@@ -394,7 +392,6 @@ Public Class frmMain
                                         End If
                                         Thread.Sleep(5)
                                     Next
-                                    sPort = response
                                     ' The reply must contain the expected module identifier before
                                     ' any further setup is sent.
                                     If InStr(response.ToUpper(), "SIERRA") <> 0 Then
@@ -416,7 +413,6 @@ Public Class frmMain
                                             End If
                                             Thread.Sleep(5)
                                         Next
-                                        sPort = response
                                         ' A reply containing "916" leads to the second SRBTSYSTEM
                                         ' command, whose reply must hold OK; any other reply must
                                         ' itself contain OK.
@@ -439,7 +435,6 @@ Public Class frmMain
                                                 End If
                                                 Thread.Sleep(5)
                                             Next
-                                            sPort = response
                                             If InStr(response.ToUpper(), "OK") <> 0 Then gDongleDetected = True
                                         ElseIf InStr(response.ToUpper(), "OK") <> 0 Then
                                             gDongleDetected = True
@@ -463,7 +458,6 @@ Public Class frmMain
                                                 End If
                                                 Thread.Sleep(5)
                                             Next
-                                            sPort = response
                                             ' Same pattern: a reply with "916" retries at 6,6 and
                                             ' that reply must hold OK; otherwise the 7,7 reply
                                             ' must hold OK.
@@ -486,7 +480,6 @@ Public Class frmMain
                                                     End If
                                                     Thread.Sleep(5)
                                                 Next
-                                                sPort = response
                                                 If InStr(response.ToUpper(), "OK") = 0 Then gDongleDetected = False
                                             ElseIf InStr(response.ToUpper(), "OK") = 0 Then
                                                 gDongleDetected = False
@@ -512,7 +505,6 @@ Public Class frmMain
                                                     End If
                                                     Thread.Sleep(5)
                                                 Next
-                                                sPort = response
                                             End If
 
                                             If gDongleDetected = True Then
@@ -533,7 +525,6 @@ Public Class frmMain
                                                     End If
                                                     Thread.Sleep(5)
                                                 Next
-                                                sPort = response
                                                 ' The state command must answer OK or detection
                                                 ' fails.
                                                 If InStr(response.ToUpper(), "OK") = 0 Then gDongleDetected = False
@@ -557,7 +548,6 @@ Public Class frmMain
                                                     End If
                                                     Thread.Sleep(5)
                                                 Next
-                                                sPort = response
                                                 If InStr(response.ToUpper(), "ADDR") <> 0 Then
                                                     ' Takes the 17 characters after the first double
                                                     ' quote. With no quote, InStr gives 0 and the copy
