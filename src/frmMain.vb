@@ -286,8 +286,8 @@ Public Class frmMain
             Me.connectThread.Abort()
             If Me.serialPort.IsOpen Then
                 Me.serialPort.DiscardInBuffer()
-                Dim N = Encoding.Default.GetBytes("AT+SRBTSTATE=0,0" & vbCr)
-                Me.serialPort.Write(N, 0, N.Length)
+                Dim command = Encoding.Default.GetBytes("AT+SRBTSTATE=0,0" & vbCr)
+                Me.serialPort.Write(command, 0, command.Length)
                 ' Waits until the command has left the buffer, so Close does not cut it off.
                 While Me.serialPort.BytesToWrite > 0
                 End While
@@ -358,8 +358,8 @@ Public Class frmMain
                             'check name
 
                             Me.serialPort.DiscardInBuffer()
-                            Dim N = Encoding.Default.GetBytes("AT+SRBTNAME?" & vbCr)
-                            Me.serialPort.Write(N, 0, N.Length)
+                            Dim command = Encoding.Default.GetBytes("AT+SRBTNAME?" & vbCr)
+                            Me.serialPort.Write(command, 0, command.Length)
                             Thread.Sleep(250)
                             If Me.serialPort.BytesToRead > 0 Then
                                 Me.serialPort.Read(rxBuf, 0, Me.serialPort.BytesToRead)
@@ -377,8 +377,8 @@ Public Class frmMain
                                     System.Array.Clear(rxBuf, 0, rxBuf.Length)
                                     Me.serialPort.DiscardInBuffer()
 
-                                    N = Encoding.Default.GetBytes("AT+FMI" & vbCr)
-                                    Me.serialPort.Write(N, 0, N.Length)
+                                    command = Encoding.Default.GetBytes("AT+FMI" & vbCr)
+                                    Me.serialPort.Write(command, 0, command.Length)
                                     Thread.Sleep(250)
 
                                     ' Waits up to 500 ms more for the first byte, then reads only what
@@ -401,8 +401,8 @@ Public Class frmMain
                                         System.Array.Clear(rxBuf, 0, rxBuf.Length)
                                         Me.serialPort.DiscardInBuffer()
 
-                                        N = Encoding.Default.GetBytes("AT+SRBTSYSTEM=2" & vbCr)
-                                        Me.serialPort.Write(N, 0, N.Length)
+                                        command = Encoding.Default.GetBytes("AT+SRBTSYSTEM=2" & vbCr)
+                                        Me.serialPort.Write(command, 0, command.Length)
                                         Thread.Sleep(250)
 
                                         For wait As Integer = 0 To 500 Step 5
@@ -423,8 +423,8 @@ Public Class frmMain
                                             System.Array.Clear(rxBuf, 0, rxBuf.Length)
                                             Me.serialPort.DiscardInBuffer()
 
-                                            N = Encoding.Default.GetBytes("AT+SRBTSYSTEM=1" & vbCr)
-                                            Me.serialPort.Write(N, 0, N.Length)
+                                            command = Encoding.Default.GetBytes("AT+SRBTSYSTEM=1" & vbCr)
+                                            Me.serialPort.Write(command, 0, command.Length)
                                             Thread.Sleep(250)
 
                                             For wait As Integer = 0 To 500 Step 5
@@ -446,8 +446,8 @@ Public Class frmMain
                                             System.Array.Clear(rxBuf, 0, rxBuf.Length)
                                             Me.serialPort.DiscardInBuffer()
 
-                                            N = Encoding.Default.GetBytes("AT+SRBTCTXPWR=7,7" & vbCr)
-                                            Me.serialPort.Write(N, 0, N.Length)
+                                            command = Encoding.Default.GetBytes("AT+SRBTCTXPWR=7,7" & vbCr)
+                                            Me.serialPort.Write(command, 0, command.Length)
                                             Thread.Sleep(250)
 
                                             For wait As Integer = 0 To 500 Step 5
@@ -468,8 +468,8 @@ Public Class frmMain
                                                 System.Array.Clear(rxBuf, 0, rxBuf.Length)
                                                 Me.serialPort.DiscardInBuffer()
 
-                                                N = Encoding.Default.GetBytes("AT+SRBTCTXPWR=6,6" & vbCr)
-                                                Me.serialPort.Write(N, 0, N.Length)
+                                                command = Encoding.Default.GetBytes("AT+SRBTCTXPWR=6,6" & vbCr)
+                                                Me.serialPort.Write(command, 0, command.Length)
                                                 Thread.Sleep(250)
 
                                                 For wait As Integer = 0 To 500 Step 5
@@ -493,8 +493,8 @@ Public Class frmMain
 
                                                 ' The reply to the profile command is read but not
                                                 ' checked.
-                                                N = Encoding.Default.GetBytes("AT+SRBTCPROFILES=1" & vbCr)
-                                                Me.serialPort.Write(N, 0, N.Length)
+                                                command = Encoding.Default.GetBytes("AT+SRBTCPROFILES=1" & vbCr)
+                                                Me.serialPort.Write(command, 0, command.Length)
                                                 Thread.Sleep(250)
 
                                                 For wait As Integer = 0 To 500 Step 5
@@ -513,8 +513,8 @@ Public Class frmMain
                                                 System.Array.Clear(rxBuf, 0, rxBuf.Length)
                                                 Me.serialPort.DiscardInBuffer()
 
-                                                N = Encoding.Default.GetBytes("AT+SRBTSTATE=1,2" & vbCr)
-                                                Me.serialPort.Write(N, 0, N.Length)
+                                                command = Encoding.Default.GetBytes("AT+SRBTSTATE=1,2" & vbCr)
+                                                Me.serialPort.Write(command, 0, command.Length)
                                                 Thread.Sleep(250)
 
                                                 For wait As Integer = 0 To 500 Step 5
@@ -536,8 +536,8 @@ Public Class frmMain
                                                 System.Array.Clear(rxBuf, 0, rxBuf.Length)
                                                 Me.serialPort.DiscardInBuffer()
 
-                                                N = Encoding.Default.GetBytes("AT+SRBTADDR?" & vbCr)
-                                                Me.serialPort.Write(N, 0, N.Length)
+                                                command = Encoding.Default.GetBytes("AT+SRBTADDR?" & vbCr)
+                                                Me.serialPort.Write(command, 0, command.Length)
                                                 Thread.Sleep(250)
 
                                                 For wait As Integer = 0 To 500 Step 5
@@ -1039,8 +1039,8 @@ Public Class frmMain
                                                        Else
                                                            reply = "NAK"
                                                        End If
-                                                       Dim N = Encoding.Default.GetBytes("AT+SRSPPSND=" & channel & ",""" & reply & """" & vbCr)
-                                                       serialPort.Write(N, 0, N.Length)
+                                                       Dim command = Encoding.Default.GetBytes("AT+SRSPPSND=" & channel & ",""" & reply & """" & vbCr)
+                                                       serialPort.Write(command, 0, command.Length)
                                                    End Sub)
                                 ElseIf InStr(sb.ToString(), "FW?") <> 0 Then
                                     Me.BeginInvoke(Sub()
@@ -1056,8 +1056,8 @@ Public Class frmMain
                                                        Else
                                                            reply = "0"
                                                        End If
-                                                       Dim N = Encoding.Default.GetBytes("AT+SRSPPSND=" & channel & ",""" & reply & """" & vbCr)
-                                                       serialPort.Write(N, 0, N.Length)
+                                                       Dim command = Encoding.Default.GetBytes("AT+SRSPPSND=" & channel & ",""" & reply & """" & vbCr)
+                                                       serialPort.Write(command, 0, command.Length)
                                                    End Sub)
                                 ElseIf InStr(sb.ToString(), "FW#") <> 0 Then
                                     Me.BeginInvoke(Sub()
