@@ -648,7 +648,7 @@ Public Class frmMain
                     ' exactly, so both sides must change together. Dropping seconds only works
                     ' because stored times come from yyMMddHHmm and always have zero seconds.
                     tempDateTimeStr = tempDateTime.ToString("dd/MM/yyyy HH:mm")
-                    row("Date/Time") = Mid(tempDateTimeStr, 1, tempDateTimeStr.Length)
+                    row("Date/Time") = tempDateTimeStr
                     row("Cycle No.") = updateReader(4)
                     row("Status") = statusLUT(CShort(updateReader(5)))
                     dataTable.Rows.Add(row)
@@ -914,7 +914,7 @@ Public Class frmMain
                                                        Dim cycleTime As DateTime
                                                        ' Field 8 carries the time as yyMMddHHmm; a value
                                                        ' that doesn't parse drops the record with no ACK.
-                                                       If Not DateTime.TryParseExact(fields(8).ToString(), "yyMMddHHmm", Nothing, System.Globalization.DateTimeStyles.None, cycleTime) Then
+                                                       If Not DateTime.TryParseExact(fields(8), "yyMMddHHmm", Nothing, System.Globalization.DateTimeStyles.None, cycleTime) Then
                                                            Exit Sub
                                                        End If
                                                        Dim insertCon As New OleDbConnection
@@ -983,7 +983,7 @@ Public Class frmMain
                                                            Exit Sub
                                                        End If
                                                        Dim eventTime As DateTime
-                                                       If Not DateTime.TryParseExact(fields(8).ToString(), "yyMMddHHmm", Nothing, System.Globalization.DateTimeStyles.None, eventTime) Then
+                                                       If Not DateTime.TryParseExact(fields(8), "yyMMddHHmm", Nothing, System.Globalization.DateTimeStyles.None, eventTime) Then
                                                            Exit Sub
                                                        End If
                                                        Dim insertCon As New OleDbConnection
@@ -1338,8 +1338,7 @@ Public Class frmMain
     ''' 3.937008, so 15 mm gives 59.06 and 80 mm gives 314.96.
     ''' </summary>
     Private Function mmToPoints(mm As Short) As Single
-        Dim points As Single = CSng((mm * PointsPerMM))
-        Return points
+        Return mm * PointsPerMM
     End Function
 
 
@@ -1380,7 +1379,7 @@ Public Class frmMain
                     ' double-click and print handlers parse this cell back with that exact
                     ' pattern.
                     tempDateTimeStr = tempDateTime.ToString("dd/MM/yyyy HH:mm")
-                    row("Date/Time") = Mid(tempDateTimeStr, 1, tempDateTimeStr.Length)
+                    row("Date/Time") = tempDateTimeStr
                     row("Cycle No.") = gridReader(4)
                     row("Status") = statusLUT(CShort(gridReader(5)))
                     gridDataTable.Rows.Add(row)
