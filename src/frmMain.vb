@@ -1239,8 +1239,8 @@ Public Class frmMain
                 ' Column 23 is new_timestamp, appended last by the startup migration; the other
                 ' ordinals below follow the same layout as the double-click view.
                 Dim printTime As DateTime = commandReader(23)
-                Dim date_ As String = printTime.ToString("dd/MM/yyyy")
-                Dim time_ As String = printTime.ToString("HH:mm")
+                Dim dateText As String = printTime.ToString("dd/MM/yyyy")
+                Dim timeText As String = printTime.ToString("HH:mm")
 
                 ' Places the logo 112 mm from the left and 7 mm down.
                 logoPoint = New Point(mmToPoints(border + 110), mmToPoints(border + 5))
@@ -1259,10 +1259,10 @@ Public Class frmMain
                 e.Graphics.DrawString(commandReader(3), myfont2, mybrush, mmToPoints(labelOffset), mmToPoints(y)) 'left align
                 y = y + 5
                 e.Graphics.DrawString("Date:", myfont3, mybrush, mmToPoints(textOffset), mmToPoints(y)) 'left align
-                e.Graphics.DrawString(date_, myfont2, mybrush, mmToPoints(labelOffset), mmToPoints(y)) 'left align
+                e.Graphics.DrawString(dateText, myfont2, mybrush, mmToPoints(labelOffset), mmToPoints(y)) 'left align
                 y = y + 5
                 e.Graphics.DrawString("Time:", myfont3, mybrush, mmToPoints(textOffset), mmToPoints(y)) 'left align
-                e.Graphics.DrawString(time_, myfont2, mybrush, mmToPoints(labelOffset), mmToPoints(y)) 'left align
+                e.Graphics.DrawString(timeText, myfont2, mybrush, mmToPoints(labelOffset), mmToPoints(y)) 'left align
                 y = y + 5
                 e.Graphics.DrawString("Cycle No.:", myfont3, mybrush, mmToPoints(textOffset), mmToPoints(y)) 'left align
                 e.Graphics.DrawString(commandReader(8), myfont2, mybrush, mmToPoints(labelOffset), mmToPoints(y)) 'left align
