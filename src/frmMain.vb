@@ -116,7 +116,7 @@ Public Class frmMain
         btnArchivePrint.Enabled = False
     End Sub
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub frmMain_Load(sender As Object, e As EventArgs) Handles Me.Load
         ' With the designer title this gives "TalroRio V2.1.0".
         Me.Text = Me.Text & " V" & MAJOR.ToString() & "." & MINOR.ToString() & "." & REVISION.ToString
 
@@ -142,7 +142,7 @@ Public Class frmMain
     ''' both tables, then starts the dongle search. It must finish before Update_View, which queries
     ''' new_timestamp.
     ''' </summary>
-    Private Sub Form1_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+    Private Sub frmMain_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         Dim updateCon As New OleDbConnection
         updateCon.ConnectionString = connectionString
         Dim updateCmd As OleDbCommand = updateCon.CreateCommand
@@ -272,7 +272,7 @@ Public Class frmMain
     ''' cleared and both events are set, so blocked workers wake and exit their loops before the
     ''' port is closed.
     ''' </summary>
-    Private Sub Form1_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmMain_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         While doingBluetooth
             My.Application.DoEvents()
         End While
